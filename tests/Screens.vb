@@ -22,7 +22,6 @@ Friend Module Screens
         Loop
         IO.File.WriteAllText(Application.StartupPath & "/figures/url.txt", url)
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy(url)
-        Environment.CurrentDirectory = Application.StartupPath
         Return url
     End Function
 
@@ -33,7 +32,11 @@ Friend Module Screens
         Next
     End Sub
 
+    ''' <summary>
+    ''' Shows the screen as the program does, from the program's folder.
+    ''' </summary>
     Function Shown(ByVal screen As Form) As Form
+        Environment.CurrentDirectory = Application.StartupPath
         screen.Show()
         Return screen
     End Function
@@ -58,8 +61,11 @@ Friend Module Screens
                                Next
                            End Sub
         t.Start()
-        Raise(screen.Controls(label), "Click", EventArgs.Empty)
-        t.Dispose()
+        Try
+            Raise(screen.Controls(label), "Click", EventArgs.Empty)
+        Finally
+            t.Dispose()
+        End Try
         Return seen.Select(Function(f) If(TryCast(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f), String), f.GetType().FullName)).ToList()
     End Function
 End Module
