@@ -47,7 +47,7 @@ Public Class dibaj
     Private Sub Label2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label2.Click
         ' The library's namespace and class share its file name, e.g. cyjy.dll holds cyjy.cyjy.
         If IO.File.Exists(Application.StartupPath & "\cyjy.dll") = True Then
-            Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom("cyjy.dll")
+            Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(Application.StartupPath & "\cyjy.dll")
             Dim ty As Type = asm.GetType("cyjy.cyjy", False)
             ' ShowDialog blocks this screen until the module form closes.
             Dim o As Form = TryCast(Activator.CreateInstance(ty), Form)
@@ -57,7 +57,7 @@ Public Class dibaj
             ' The missing library's name overwrites figures\xiaz.txt before the downloader form
             ' opens.
             xieru(Application.StartupPath & "\figures\xiaz.txt", "cyjy.dll")
-            Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom("xiazaid.dll")
+            Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(Application.StartupPath & "\xiazaid.dll")
             Dim ty As Type = asm.GetType("xiazaid.xiazaid", False)
             Dim o As Form = TryCast(Activator.CreateInstance(ty), Form)
             '如果是Form 或继承于Form 的 可以这样写：
@@ -137,14 +137,14 @@ Public Class dibaj
     End Sub
     Private Sub Label3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label3.Click
         If IO.File.Exists(Application.StartupPath & "\sjjy.dll") = True Then
-            Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom("sjjy.dll")
+            Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(Application.StartupPath & "\sjjy.dll")
             Dim ty As Type = asm.GetType("sjjy.sjjy", False)
             Dim o As Form = TryCast(Activator.CreateInstance(ty), Form)
             '如果是Form 或继承于Form 的 可以这样写：
             o.ShowDialog()
         Else
             xieru(Application.StartupPath & "\figures\xiaz.txt", "sjjy.dll")
-            Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom("xiazaid.dll")
+            Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(Application.StartupPath & "\xiazaid.dll")
             Dim ty As Type = asm.GetType("xiazaid.xiazaid", False)
             Dim o As Form = TryCast(Activator.CreateInstance(ty), Form)
             '如果是Form 或继承于Form 的 可以这样写：
@@ -170,14 +170,14 @@ Public Class dibaj
     End Sub
     Private Sub Label4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label4.Click
         If IO.File.Exists(Application.StartupPath & "\ysjy.dll") = True Then
-            Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom("ysjy.dll")
+            Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(Application.StartupPath & "\ysjy.dll")
             Dim ty As Type = asm.GetType("ysjy.ysjy", False)
             Dim o As Form = TryCast(Activator.CreateInstance(ty), Form)
             '如果是Form 或继承于Form 的 可以这样写：
             o.ShowDialog()
         Else
             xieru(Application.StartupPath & "\figures\xiaz.txt", "ysjy.dll")
-            Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom("xiazaid.dll")
+            Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(Application.StartupPath & "\xiazaid.dll")
             Dim ty As Type = asm.GetType("xiazaid.xiazaid", False)
             Dim o As Form = TryCast(Activator.CreateInstance(ty), Form)
             '如果是Form 或继承于Form 的 可以这样写：

@@ -39,7 +39,7 @@ Public Class dijiuj
     Private Sub Label2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label2.Click
         If System.IO.File.Exists(Application.StartupPath + "\jycsh.dll") Then
 
-            Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom("jycsh.dll")
+            Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(Application.StartupPath + "\jycsh.dll")
             Dim obtype As Type = ass.GetType("jycsh.jycsh", False)
             Dim frm As Form
             frm = TryCast(Activator.CreateInstance(obtype), Form)
@@ -48,7 +48,7 @@ Public Class dijiuj
             ' The missing module's file name replaces the content of xiaz.txt before the
             ' downloader form is created.
             xieru(Application.StartupPath + "\figures\xiaz.txt", "jycsh.dll")
-            Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom("xiazaid.dll")
+            Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(Application.StartupPath + "\xiazaid.dll")
             Dim obtype As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim frm As Form
             frm = TryCast(Activator.CreateInstance(obtype), Form)
@@ -123,14 +123,14 @@ Public Class dijiuj
     Private Sub Label3_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         If System.IO.File.Exists(Application.StartupPath + "\ciyld.dll") Then
 
-            Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom("ciyld.dll")
+            Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(Application.StartupPath + "\ciyld.dll")
             Dim obtype As Type = ass.GetType("ciyld.ciyld", False)
             Dim frm As Form
             frm = TryCast(Activator.CreateInstance(obtype), Form)
             frm.ShowDialog()
         Else
             xieru(Application.StartupPath + "\figures\xiaz.txt", "ciyld.dll")
-            Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom("xiazaid.dll")
+            Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(Application.StartupPath + "\xiazaid.dll")
             Dim obtype As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim frm As Form
             frm = TryCast(Activator.CreateInstance(obtype), Form)
@@ -157,14 +157,14 @@ Public Class dijiuj
     Private Sub Label4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label4.Click
         If System.IO.File.Exists(Application.StartupPath + "\xxjyj.dll") Then
 
-            Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom("xxjyj.dll")
+            Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(Application.StartupPath + "\xxjyj.dll")
             Dim obtype As Type = ass.GetType("xxjyj.xxjyj", False)
             Dim frm As Form
             frm = TryCast(Activator.CreateInstance(obtype), Form)
             frm.ShowDialog()
         Else
             xieru(Application.StartupPath + "\figures\xiaz.txt", "xxjyj.dll")
-            Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom("xiazaid.dll")
+            Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(Application.StartupPath + "\xiazaid.dll")
             Dim obtype As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim frm As Form
             frm = TryCast(Activator.CreateInstance(obtype), Form)

@@ -42,7 +42,7 @@ Public Class diliuj
         If File.Exists(Application.StartupPath & "\yyjy.dll") Then
             Dim a As Assembly
             Dim t As Type
-            a = System.Reflection.Assembly.LoadFrom("yyjy.dll")
+            a = System.Reflection.Assembly.LoadFrom(Application.StartupPath & "\yyjy.dll")
             t = a.GetType("yyjy.yyjy", False)
             Dim ob As Form
             ob = TryCast(Activator.CreateInstance(t), Form)
@@ -53,7 +53,7 @@ Public Class diliuj
             xieru(Application.StartupPath & "\figures\xiaz.txt", "yyjy.dll")
             Dim a As Assembly
             Dim t As Type
-            a = System.Reflection.Assembly.LoadFrom("xiazaid.dll")
+            a = System.Reflection.Assembly.LoadFrom(Application.StartupPath & "\xiazaid.dll")
             t = a.GetType("xiazaid.xiazaid", False)
             Dim ob As Form
             ob = TryCast(Activator.CreateInstance(t), Form)
@@ -139,7 +139,7 @@ Public Class diliuj
         If File.Exists(Application.StartupPath & "\sjjy.dll") Then
             Dim a As Assembly
             Dim t As Type
-            a = System.Reflection.Assembly.LoadFrom("sjjy.dll")
+            a = System.Reflection.Assembly.LoadFrom(Application.StartupPath & "\sjjy.dll")
             t = a.GetType("sjjy.sjjy", False)
             Dim ob As Form
             ob = TryCast(Activator.CreateInstance(t), Form)
@@ -148,7 +148,7 @@ Public Class diliuj
             xieru(Application.StartupPath & "\figures\xiaz.txt", "sjjy.dll")
             Dim a As Assembly
             Dim t As Type
-            a = System.Reflection.Assembly.LoadFrom("xiazaid.dll")
+            a = System.Reflection.Assembly.LoadFrom(Application.StartupPath & "\xiazaid.dll")
             t = a.GetType("xiazaid.xiazaid", False)
             Dim ob As Form
             ob = TryCast(Activator.CreateInstance(t), Form)
@@ -176,7 +176,7 @@ Public Class diliuj
         If File.Exists(Application.StartupPath & "\ysjy.dll") Then
             Dim a As Assembly
             Dim t As Type
-            a = System.Reflection.Assembly.LoadFrom("ysjy.dll")
+            a = System.Reflection.Assembly.LoadFrom(Application.StartupPath & "\ysjy.dll")
             t = a.GetType("ysjy.ysjy", False)
             Dim ob As Form
             ob = TryCast(Activator.CreateInstance(t), Form)
@@ -185,7 +185,7 @@ Public Class diliuj
             xieru(Application.StartupPath & "\figures\xiaz.txt", "ysjy.dll")
             Dim a As Assembly
             Dim t As Type
-            a = System.Reflection.Assembly.LoadFrom("xiazaid.dll")
+            a = System.Reflection.Assembly.LoadFrom(Application.StartupPath & "\xiazaid.dll")
             t = a.GetType("xiazaid.xiazaid", False)
             Dim ob As Form
             ob = TryCast(Activator.CreateInstance(t), Form)

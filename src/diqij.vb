@@ -73,7 +73,7 @@ Public Class diqij
     Private Sub Label2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label2.Click
         If System.IO.File.Exists(Application.StartupPath & "\jxjy.dll") Then
             Dim ass As Reflection.Assembly '根据dll的引用创建一个程序集
-            ass = Reflection.Assembly.LoadFrom("jxjy.dll") '加载dll文件
+            ass = Reflection.Assembly.LoadFrom(Application.StartupPath & "\jxjy.dll") '加载dll文件
             Dim formType As Type = ass.GetType("jxjy.jxjy", False)
             Dim f2 As Form = TryCast(Activator.CreateInstance(formType), Form)
             f2.ShowDialog()
@@ -82,7 +82,7 @@ Public Class diqij
             ' is overwritten, it holds only the latest name.
             xieru(Application.StartupPath & "\figures\xiaz.txt", "jxjy.dll")
             Dim ass As Reflection.Assembly '根据dll的引用创建一个程序集
-            ass = Reflection.Assembly.LoadFrom("xiazaid.dll") '加载dll文件
+            ass = Reflection.Assembly.LoadFrom(Application.StartupPath & "\xiazaid.dll") '加载dll文件
             Dim formType As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim f2 As Form = TryCast(Activator.CreateInstance(formType), Form)
             f2.ShowDialog()
@@ -155,14 +155,14 @@ Public Class diqij
     Private Sub Label3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label3.Click
         If System.IO.File.Exists(Application.StartupPath & "\sjjy.dll") Then '如果 文件存在就创建一个窗体
             Dim ass As Reflection.Assembly '根据dll的引用创建一个程序集
-            ass = Reflection.Assembly.LoadFrom("sjjy.dll") '加载dll文件
+            ass = Reflection.Assembly.LoadFrom(Application.StartupPath & "\sjjy.dll") '加载dll文件
             Dim formType As Type = ass.GetType("sjjy.sjjy", False)
             Dim f2 As Form = TryCast(Activator.CreateInstance(formType), Form)
             f2.ShowDialog()
         Else
             xieru(Application.StartupPath & "\figures\xiaz.txt", "sjjy.dll")
             Dim ass As Reflection.Assembly '根据dll的引用创建一个程序集
-            ass = Reflection.Assembly.LoadFrom("xiazaid.dll") '加载dll文件
+            ass = Reflection.Assembly.LoadFrom(Application.StartupPath & "\xiazaid.dll") '加载dll文件
             Dim formType As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim f2 As Form = TryCast(Activator.CreateInstance(formType), Form)
             f2.ShowDialog()
@@ -191,14 +191,14 @@ Public Class diqij
     Private Sub Label4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label4.Click
         If System.IO.File.Exists(Application.StartupPath & "\ysjy.dll") Then
             Dim ass As Reflection.Assembly '根据dll的引用创建一个程序集
-            ass = Reflection.Assembly.LoadFrom("ysjy.dll") '加载dll文件
+            ass = Reflection.Assembly.LoadFrom(Application.StartupPath & "\ysjy.dll") '加载dll文件
             Dim formType As Type = ass.GetType("ysjy.ysjy", False)
             Dim f2 As Form = TryCast(Activator.CreateInstance(formType), Form)
             f2.ShowDialog()
         Else
             xieru(Application.StartupPath & "\figures\xiaz.txt", "ysjy.dll")
             Dim ass As Reflection.Assembly '根据dll的引用创建一个程序集
-            ass = Reflection.Assembly.LoadFrom("xiazaid.dll") '加载dll文件
+            ass = Reflection.Assembly.LoadFrom(Application.StartupPath & "\xiazaid.dll") '加载dll文件
             Dim formType As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim f2 As Form = TryCast(Activator.CreateInstance(formType), Form)
             f2.ShowDialog()

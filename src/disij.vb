@@ -32,7 +32,7 @@ Public Class disij
     End Sub
     Private Sub Label2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label2.Click
         If System.IO.File.Exists(Application.StartupPath & "\jxjy.dll") = True Then
-            Dim rm As Reflection.Assembly = Reflection.Assembly.LoadFrom("jxjy.dll")
+            Dim rm As Reflection.Assembly = Reflection.Assembly.LoadFrom(Application.StartupPath & "\jxjy.dll")
             ' The add-on must contain a type named jxjy.jxjy that derives from Form.
             Dim t As Type = rm.GetType("jxjy.jxjy", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
@@ -41,7 +41,7 @@ Public Class disij
             ' xiaz.txt is overwritten, not appended, so it holds only the last requested module
             ' name. It is written before the downloader form opens.
             xieru(Application.StartupPath & "\figures" & "\xiaz.txt", "jxjy.dll")
-            Dim rm1 As Reflection.Assembly = Reflection.Assembly.LoadFrom("xiazaid.dll")
+            Dim rm1 As Reflection.Assembly = Reflection.Assembly.LoadFrom(Application.StartupPath & "\xiazaid.dll")
             Dim t1 As Type = rm1.GetType("xiazaid.xiazaid", False)
             Dim f1 As Form = TryCast(Activator.CreateInstance(t1), Form)
             f1.ShowDialog()
@@ -116,13 +116,13 @@ Public Class disij
 
     Private Sub Label3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label3.Click
         If System.IO.File.Exists(Application.StartupPath & "\sjjy.dll") = True Then
-            Dim rm As Reflection.Assembly = Reflection.Assembly.LoadFrom("sjjy.dll")
+            Dim rm As Reflection.Assembly = Reflection.Assembly.LoadFrom(Application.StartupPath & "\sjjy.dll")
             Dim t As Type = rm.GetType("sjjy.sjjy", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
         Else
             xieru(Application.StartupPath & "\figures" & "\xiaz.txt", "sjjy.dll")
-            Dim rm1 As Reflection.Assembly = Reflection.Assembly.LoadFrom("xiazaid.dll")
+            Dim rm1 As Reflection.Assembly = Reflection.Assembly.LoadFrom(Application.StartupPath & "\xiazaid.dll")
             Dim t1 As Type = rm1.GetType("xiazaid.xiazaid", False)
             Dim f1 As Form = TryCast(Activator.CreateInstance(t1), Form)
             f1.ShowDialog()
@@ -145,13 +145,13 @@ Public Class disij
 
     Private Sub Label4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label4.Click
         If System.IO.File.Exists(Application.StartupPath & "\ysjy.dll") = True Then
-            Dim rm As Reflection.Assembly = Reflection.Assembly.LoadFrom("ysjy.dll")
+            Dim rm As Reflection.Assembly = Reflection.Assembly.LoadFrom(Application.StartupPath & "\ysjy.dll")
             Dim t As Type = rm.GetType("ysjy.ysjy", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
         Else
             xieru(Application.StartupPath & "\figures" & "\xiaz.txt", "ysjy.dll")
-            Dim rm1 As Reflection.Assembly = Reflection.Assembly.LoadFrom("xiazaid.dll")
+            Dim rm1 As Reflection.Assembly = Reflection.Assembly.LoadFrom(Application.StartupPath & "\xiazaid.dll")
             Dim t1 As Type = rm1.GetType("xiazaid.xiazaid", False)
             Dim f1 As Form = TryCast(Activator.CreateInstance(t1), Form)
             f1.ShowDialog()

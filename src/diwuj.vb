@@ -44,7 +44,7 @@ Public Class diwuj
     Private Sub Label2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label2.Click
         If File.Exists(Application.StartupPath + "\cyjy.dll") Then
             Dim ass As System.Reflection.Assembly
-            ass = System.Reflection.Assembly.LoadFrom("cyjy.dll")
+            ass = System.Reflection.Assembly.LoadFrom(Application.StartupPath + "\cyjy.dll")
             ' The module must define a Form subclass named after its file, e.g. cyjy.cyjy in
             ' cyjy.dll.
             Dim t As Type = ass.GetType("cyjy.cyjy", False)
@@ -55,7 +55,7 @@ Public Class diwuj
             ' overwritten, so it holds only the latest request.
             xieru(Application.StartupPath + "\figures\xiaz.txt", "cyjy.dll")
             Dim ass As System.Reflection.Assembly
-            ass = System.Reflection.Assembly.LoadFrom("xiazaid.dll")
+            ass = System.Reflection.Assembly.LoadFrom(Application.StartupPath + "\xiazaid.dll")
             Dim t As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
@@ -132,14 +132,14 @@ Public Class diwuj
     Private Sub Label3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label3.Click
         If File.Exists(Application.StartupPath + "\sjjy.dll") Then
             Dim ass As System.Reflection.Assembly
-            ass = System.Reflection.Assembly.LoadFrom("sjjy.dll")
+            ass = System.Reflection.Assembly.LoadFrom(Application.StartupPath + "\sjjy.dll")
             Dim t As Type = ass.GetType("sjjy.sjjy", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
         Else
             xieru(Application.StartupPath + "\figures\xiaz.txt", "sjjy.dll")
             Dim ass As System.Reflection.Assembly
-            ass = System.Reflection.Assembly.LoadFrom("xiazaid.dll")
+            ass = System.Reflection.Assembly.LoadFrom(Application.StartupPath + "\xiazaid.dll")
             Dim t As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
@@ -165,14 +165,14 @@ Public Class diwuj
     Private Sub Label4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label4.Click
         If File.Exists(Application.StartupPath + "\ysjy.dll") Then
             Dim ass As System.Reflection.Assembly
-            ass = System.Reflection.Assembly.LoadFrom("ysjy.dll")
+            ass = System.Reflection.Assembly.LoadFrom(Application.StartupPath + "\ysjy.dll")
             Dim t As Type = ass.GetType("ysjy.ysjy", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
         Else
             xieru(Application.StartupPath + "\figures\xiaz.txt", "ysjy.dll")
             Dim ass As System.Reflection.Assembly
-            ass = System.Reflection.Assembly.LoadFrom("xiazaid.dll")
+            ass = System.Reflection.Assembly.LoadFrom(Application.StartupPath + "\xiazaid.dll")
             Dim t As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()

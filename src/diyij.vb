@@ -40,7 +40,7 @@ Public Class diyij
     Private Sub Label2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label2.Click
         If File.Exists(Application.StartupPath + "\yinqiej.dll") Then
             Dim ass As System.Reflection.Assembly
-            ass = System.Reflection.Assembly.LoadFrom("yinqiej.dll")
+            ass = System.Reflection.Assembly.LoadFrom(Application.StartupPath + "\yinqiej.dll")
             ' The module must define the Form subclass yinqiej.yinqiej.
             Dim t As Type = ass.GetType("yinqiej.yinqiej", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
@@ -50,7 +50,7 @@ Public Class diyij
             ' earlier request.
             xieru(Application.StartupPath + "\figures\xiaz.txt", "yinqiej.dll")
             Dim ass As System.Reflection.Assembly
-            ass = System.Reflection.Assembly.LoadFrom("xiazaid.dll")
+            ass = System.Reflection.Assembly.LoadFrom(Application.StartupPath + "\xiazaid.dll")
             Dim t As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()

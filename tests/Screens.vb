@@ -33,10 +33,10 @@ Friend Module Screens
     End Sub
 
     ''' <summary>
-    ''' Shows the screen as the program does, from the program's folder.
+    ''' Shows the screen as the program does when a shortcut starts it from another folder.
     ''' </summary>
     Function Shown(ByVal screen As Form) As Form
-        Environment.CurrentDirectory = Application.StartupPath
+        Environment.CurrentDirectory = IO.Path.GetTempPath()
         screen.Show()
         Return screen
     End Function
