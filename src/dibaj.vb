@@ -6,16 +6,17 @@ Public Class dibaj
     Dim yan As New yanzh
     Dim jib As Integer
     ''' <summary>
-    ''' The hover image is loaded from disk again on every mouse move, not once per entry.
+    ''' The hover image is loaded from disk once per entry and disposed when the pointer leaves.
     ''' </summary>
     Private Sub Label2_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label2.MouseMove
         ''通过路径获取鼠标滑过图片的路径
-        Label2.Image = Image.FromFile(Application.StartupPath & "/image/xxo.png")
+        If Label2.Image Is Nothing Then Label2.Image = Image.FromFile(Application.StartupPath & "/image/xxo.png")
 
     End Sub
 
     Private Sub Label2_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label2.MouseLeave
         ''当鼠标离开的时候 将图片清空
+        If Label2.Image IsNot Nothing Then Label2.Image.Dispose()
         Label2.Image = Nothing
 
     End Sub
@@ -29,12 +30,13 @@ Public Class dibaj
     End Sub
     Private Sub Label1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label1.MouseMove
         ''通过路径获取鼠标滑过图片的路径
-        Label1.Image = Image.FromFile(Application.StartupPath & "/image/shengji.png")
+        If Label1.Image Is Nothing Then Label1.Image = Image.FromFile(Application.StartupPath & "/image/shengji.png")
 
     End Sub
 
     Private Sub Label1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label1.MouseLeave
         ''当鼠标离开的时候 将图片清空
+        If Label1.Image IsNot Nothing Then Label1.Image.Dispose()
         Label1.Image = Nothing
 
     End Sub
@@ -120,12 +122,13 @@ Public Class dibaj
     End Sub
     Private Sub Label3_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label3.MouseMove
         ''通过路径获取鼠标滑过图片的路径
-        Label3.Image = Image.FromFile(Application.StartupPath & "/image/ynqo.png")
+        If Label3.Image Is Nothing Then Label3.Image = Image.FromFile(Application.StartupPath & "/image/ynqo.png")
 
     End Sub
 
     Private Sub Label3_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label3.MouseLeave
         ''当鼠标离开的时候 将图片清空
+        If Label3.Image IsNot Nothing Then Label3.Image.Dispose()
         Label3.Image = Nothing
 
     End Sub
@@ -153,12 +156,13 @@ Public Class dibaj
     End Sub
     Private Sub Label4_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label4.MouseMove
         ''通过路径获取鼠标滑过图片的路径
-        Label4.Image = Image.FromFile(Application.StartupPath & "/image/xxs1.png")
+        If Label4.Image Is Nothing Then Label4.Image = Image.FromFile(Application.StartupPath & "/image/xxs1.png")
 
     End Sub
 
     Private Sub Label4_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label4.MouseLeave
         ''当鼠标离开的时候 将图片清空
+        If Label4.Image IsNot Nothing Then Label4.Image.Dispose()
         Label4.Image = Nothing
 
     End Sub

@@ -4,10 +4,11 @@
 Public Class dierj
     Private yan As yanzh = New yanzh
     Private Sub Label1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label1.MouseMove
-        Label1.Image = Image.FromFile(Application.StartupPath + "/image/shengji.png")
+        If Label1.Image Is Nothing Then Label1.Image = Image.FromFile(Application.StartupPath + "/image/shengji.png")
     End Sub
 
     Private Sub Label1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label1.MouseLeave
+        If Label1.Image IsNot Nothing Then Label1.Image.Dispose()
         Label1.Image = Nothing
     End Sub
 

@@ -3,10 +3,11 @@ Public Class dijiuj
     Dim jib As Integer
 
     Private Sub Label2_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label2.MouseMove
-        Label2.Image = Image.FromFile(Application.StartupPath + "/image/xxs2.png")
+        If Label2.Image Is Nothing Then Label2.Image = Image.FromFile(Application.StartupPath + "/image/xxs2.png")
     End Sub
 
     Private Sub Label2_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label2.MouseLeave
+        If Label2.Image IsNot Nothing Then Label2.Image.Dispose()
         Label2.Image = Nothing
     End Sub
 
@@ -21,10 +22,11 @@ Public Class dijiuj
     End Sub
 
     Private Sub Label1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label1.MouseMove
-        Label1.Image = Image.FromFile(Application.StartupPath + "/image/shengji.png")
+        If Label1.Image Is Nothing Then Label1.Image = Image.FromFile(Application.StartupPath + "/image/shengji.png")
     End Sub
 
     Private Sub Label1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label1.MouseLeave
+        If Label1.Image IsNot Nothing Then Label1.Image.Dispose()
         Label1.Image = Nothing
     End Sub
 
@@ -139,10 +141,11 @@ Public Class dijiuj
     End Sub
 
     Private Sub Label4_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label4.MouseMove
-        Label4.Image = Image.FromFile(Application.StartupPath + "/image/xxj.png")
+        If Label4.Image Is Nothing Then Label4.Image = Image.FromFile(Application.StartupPath + "/image/xxj.png")
     End Sub
 
     Private Sub Label4_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label4.MouseLeave
+        If Label4.Image IsNot Nothing Then Label4.Image.Dispose()
         Label4.Image = Nothing
     End Sub
 

@@ -5,10 +5,11 @@ Imports System.Reflection
 Public Class diliuj
     Dim yan As New yanzh
     Private Sub Label2_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label2.MouseMove
-        Label2.Image = Image.FromFile(Application.StartupPath & "/image/cyl.png") '取图片
+        If Label2.Image Is Nothing Then Label2.Image = Image.FromFile(Application.StartupPath & "/image/cyl.png") '取图片
     End Sub
 
     Private Sub Label2_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label2.MouseLeave
+        If Label2.Image IsNot Nothing Then Label2.Image.Dispose()
         Label2.Image = Nothing
     End Sub
 
@@ -23,10 +24,11 @@ Public Class diliuj
     End Sub
 
     Private Sub Label1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label1.MouseMove
-        Label1.Image = Image.FromFile(Application.StartupPath & "/image/shengji.png") '取图片（升级）
+        If Label1.Image Is Nothing Then Label1.Image = Image.FromFile(Application.StartupPath & "/image/shengji.png") '取图片（升级）
     End Sub
 
     Private Sub Label1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label1.MouseLeave
+        If Label1.Image IsNot Nothing Then Label1.Image.Dispose()
         Label1.Image = Nothing
     End Sub
 
@@ -120,10 +122,11 @@ Public Class diliuj
     End Sub
 
     Private Sub Label3_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label3.MouseMove
-        Label3.Image = Image.FromFile(Application.StartupPath & "/image/ynqo.png") '取图片
+        If Label3.Image Is Nothing Then Label3.Image = Image.FromFile(Application.StartupPath & "/image/ynqo.png") '取图片
     End Sub
 
     Private Sub Label3_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label3.MouseLeave
+        If Label3.Image IsNot Nothing Then Label3.Image.Dispose()
         Label3.Image = Nothing
     End Sub
 
@@ -157,10 +160,11 @@ Public Class diliuj
     End Sub
 
     Private Sub Label4_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label4.MouseMove
-        Label4.Image = Image.FromFile(Application.StartupPath & "/image/xxs1.png") '取图片
+        If Label4.Image Is Nothing Then Label4.Image = Image.FromFile(Application.StartupPath & "/image/xxs1.png") '取图片
     End Sub
 
     Private Sub Label4_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label4.MouseLeave
+        If Label4.Image IsNot Nothing Then Label4.Image.Dispose()
         Label4.Image = Nothing
     End Sub
 

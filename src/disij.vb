@@ -5,9 +5,10 @@ Public Class disij
     Dim yan As New yanzh
     Private Sub Label2_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label2.MouseMove
         ' Shows the hover image while the pointer is over the label. MouseLeave clears it.
-        Label2.Image = Image.FromFile(Application.StartupPath & "/image/hjo.png")
+        If Label2.Image Is Nothing Then Label2.Image = Image.FromFile(Application.StartupPath & "/image/hjo.png")
     End Sub
     Private Sub Label2_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label2.MouseLeave
+        If Label2.Image IsNot Nothing Then Label2.Image.Dispose()
         Label2.Image = Nothing
     End Sub
     Private Sub Label2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label2.MouseDown
@@ -19,9 +20,10 @@ Public Class disij
         Label2.Top = Label2.Top - 1
     End Sub
     Private Sub Label1_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label1.MouseMove
-        Label1.Image = Image.FromFile(Application.StartupPath & "/image/shengji.png")
+        If Label1.Image Is Nothing Then Label1.Image = Image.FromFile(Application.StartupPath & "/image/shengji.png")
     End Sub
     Private Sub Label1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label1.MouseLeave
+        If Label1.Image IsNot Nothing Then Label1.Image.Dispose()
         Label1.Image = Nothing
     End Sub
     Private Sub Label1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label1.MouseDown
@@ -102,9 +104,10 @@ Public Class disij
         sw.Close()
     End Sub
     Private Sub Label3_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label3.MouseMove
-        Label3.Image = Image.FromFile(Application.StartupPath & "/image/ynqo.png")
+        If Label3.Image Is Nothing Then Label3.Image = Image.FromFile(Application.StartupPath & "/image/ynqo.png")
     End Sub
     Private Sub Label3_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label3.MouseLeave
+        If Label3.Image IsNot Nothing Then Label3.Image.Dispose()
         Label3.Image = Nothing
     End Sub
     Private Sub Label3_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label3.MouseDown
@@ -131,9 +134,10 @@ Public Class disij
     End Sub
 
     Private Sub Label4_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label4.MouseMove
-        Label4.Image = Image.FromFile(Application.StartupPath & "/image/xxs1.png")
+        If Label4.Image Is Nothing Then Label4.Image = Image.FromFile(Application.StartupPath & "/image/xxs1.png")
     End Sub
     Private Sub Label4_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label4.MouseLeave
+        If Label4.Image IsNot Nothing Then Label4.Image.Dispose()
         Label4.Image = Nothing
     End Sub
     Private Sub Label4_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label4.MouseDown

@@ -6,12 +6,13 @@ Imports System.IO
 Public Class diwuj
     Private yan As yanzh = New yanzh
     Private Sub Label2_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label2.MouseMove
-        ' The hover image is read from disk on every mouse move, so this file under image must
+        ' The hover image is read from disk once per entry, so this file under image must
         ' exist beside the executable.
-        Label2.Image = Image.FromFile(Application.StartupPath + "/image/xxo.png")
+        If Label2.Image Is Nothing Then Label2.Image = Image.FromFile(Application.StartupPath + "/image/xxo.png")
     End Sub
 
     Private Sub Label2_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label2.MouseLeave
+        If Label2.Image IsNot Nothing Then Label2.Image.Dispose()
         Label2.Image = Nothing
     End Sub
 
@@ -26,10 +27,11 @@ Public Class diwuj
     End Sub
 
     Private Sub Label1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label1.MouseMove
-        Label1.Image = Image.FromFile(Application.StartupPath + "/image/shengji.png")
+        If Label1.Image Is Nothing Then Label1.Image = Image.FromFile(Application.StartupPath + "/image/shengji.png")
     End Sub
 
     Private Sub Label1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label1.MouseLeave
+        If Label1.Image IsNot Nothing Then Label1.Image.Dispose()
         Label1.Image = Nothing
     End Sub
 
@@ -114,10 +116,11 @@ Public Class diwuj
     End Sub
 
     Private Sub Label3_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label3.MouseMove
-        Label3.Image = Image.FromFile(Application.StartupPath + "/image/ynqo.png")
+        If Label3.Image Is Nothing Then Label3.Image = Image.FromFile(Application.StartupPath + "/image/ynqo.png")
     End Sub
 
     Private Sub Label3_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label3.MouseLeave
+        If Label3.Image IsNot Nothing Then Label3.Image.Dispose()
         Label3.Image = Nothing
     End Sub
 
@@ -147,10 +150,11 @@ Public Class diwuj
     End Sub
 
     Private Sub Label4_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label4.MouseMove
-        Label4.Image = Image.FromFile(Application.StartupPath + "/image/xxs1.png")
+        If Label4.Image Is Nothing Then Label4.Image = Image.FromFile(Application.StartupPath + "/image/xxs1.png")
     End Sub
 
     Private Sub Label4_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label4.MouseLeave
+        If Label4.Image IsNot Nothing Then Label4.Image.Dispose()
         Label4.Image = Nothing
     End Sub
 

@@ -29,9 +29,13 @@ Public Class ActivityTests
             For Each label As Control In {"Label1", "Label2", "Label3", "Label4"}.Select(Function(n) screen.Controls(n)).Where(Function(c) c IsNot Nothing)
                 Dim top As Integer = label.Top
                 Raise(label, "MouseMove", press)
-                Assert.NotNull(CType(label, Label).Image)
+                Dim hover As Drawing.Image = CType(label, Label).Image
+                Assert.NotNull(hover)
+                Raise(label, "MouseMove", press)
+                Assert.Same(hover, CType(label, Label).Image)
                 Raise(label, "MouseLeave", EventArgs.Empty)
                 Assert.Null(CType(label, Label).Image)
+                Assert.Throws(Of ArgumentException)(Function() CObj(hover.Width))
                 Raise(label, "MouseDown", press)
                 Assert.Equal(top + 1, label.Top)
                 Raise(label, "MouseUp", press)
