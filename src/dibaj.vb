@@ -55,6 +55,7 @@ Public Class dibaj
             Dim o As Form = TryCast(Activator.CreateInstance(ty), Form)
             '如果是Form 或继承于Form 的 可以这样写：
             o.ShowDialog()
+            o.Dispose()
         Else
             ' The missing library's name overwrites figures\xiaz.txt before the downloader form
             ' opens.
@@ -64,6 +65,7 @@ Public Class dibaj
             Dim o As Form = TryCast(Activator.CreateInstance(ty), Form)
             '如果是Form 或继承于Form 的 可以这样写：
             o.ShowDialog()
+            o.Dispose()
         End If
     End Sub
 
@@ -145,6 +147,7 @@ Public Class dibaj
             Dim o As Form = TryCast(Activator.CreateInstance(ty), Form)
             '如果是Form 或继承于Form 的 可以这样写：
             o.ShowDialog()
+            o.Dispose()
         Else
             xieru(Application.StartupPath & "\figures\xiaz.txt", "sjjy.dll")
             Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(Application.StartupPath & "\xiazaid.dll")
@@ -152,6 +155,7 @@ Public Class dibaj
             Dim o As Form = TryCast(Activator.CreateInstance(ty), Form)
             '如果是Form 或继承于Form 的 可以这样写：
             o.ShowDialog()
+            o.Dispose()
         End If
     End Sub
     Private Sub Label4_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label4.MouseMove
@@ -179,6 +183,7 @@ Public Class dibaj
             Dim o As Form = TryCast(Activator.CreateInstance(ty), Form)
             '如果是Form 或继承于Form 的 可以这样写：
             o.ShowDialog()
+            o.Dispose()
         Else
             xieru(Application.StartupPath & "\figures\xiaz.txt", "ysjy.dll")
             Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(Application.StartupPath & "\xiazaid.dll")
@@ -186,6 +191,7 @@ Public Class dibaj
             Dim o As Form = TryCast(Activator.CreateInstance(ty), Form)
             '如果是Form 或继承于Form 的 可以这样写：
             o.ShowDialog()
+            o.Dispose()
         End If
     End Sub
 

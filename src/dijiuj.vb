@@ -46,6 +46,7 @@ Public Class dijiuj
             Dim frm As Form
             frm = TryCast(Activator.CreateInstance(obtype), Form)
             frm.ShowDialog()
+            frm.Dispose()
         Else
             ' The missing module's file name replaces the content of xiaz.txt before the
             ' downloader form is created.
@@ -55,6 +56,7 @@ Public Class dijiuj
             Dim frm As Form
             frm = TryCast(Activator.CreateInstance(obtype), Form)
             frm.ShowDialog()
+            frm.Dispose()
         End If
     End Sub
 
@@ -130,6 +132,7 @@ Public Class dijiuj
             Dim frm As Form
             frm = TryCast(Activator.CreateInstance(obtype), Form)
             frm.ShowDialog()
+            frm.Dispose()
         Else
             xieru(Application.StartupPath + "\figures\xiaz.txt", "ciyld.dll")
             Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(Application.StartupPath + "\xiazaid.dll")
@@ -137,6 +140,7 @@ Public Class dijiuj
             Dim frm As Form
             frm = TryCast(Activator.CreateInstance(obtype), Form)
             frm.ShowDialog()
+            frm.Dispose()
         End If
     End Sub
 
@@ -165,6 +169,7 @@ Public Class dijiuj
             Dim frm As Form
             frm = TryCast(Activator.CreateInstance(obtype), Form)
             frm.ShowDialog()
+            frm.Dispose()
         Else
             xieru(Application.StartupPath + "\figures\xiaz.txt", "xxjyj.dll")
             Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(Application.StartupPath + "\xiazaid.dll")
@@ -172,6 +177,7 @@ Public Class dijiuj
             Dim frm As Form
             frm = TryCast(Activator.CreateInstance(obtype), Form)
             frm.ShowDialog()
+            frm.Dispose()
         End If
     End Sub
 

@@ -49,6 +49,7 @@ Public Class diliuj
             Dim ob As Form
             ob = TryCast(Activator.CreateInstance(t), Form)
             ob.ShowDialog()
+            ob.Dispose()
         Else
             ' The module name replaces the whole content of xiaz.txt. It is written before the
             ' downloader opens so the downloader gets the current name.
@@ -60,6 +61,7 @@ Public Class diliuj
             Dim ob As Form
             ob = TryCast(Activator.CreateInstance(t), Form)
             ob.ShowDialog()
+            ob.Dispose()
         End If
     End Sub
 
@@ -147,6 +149,7 @@ Public Class diliuj
             Dim ob As Form
             ob = TryCast(Activator.CreateInstance(t), Form)
             ob.ShowDialog()
+            ob.Dispose()
         Else
             xieru(Application.StartupPath & "\figures\xiaz.txt", "sjjy.dll")
             Dim a As Assembly
@@ -156,6 +159,7 @@ Public Class diliuj
             Dim ob As Form
             ob = TryCast(Activator.CreateInstance(t), Form)
             ob.ShowDialog()
+            ob.Dispose()
         End If
     End Sub
 
@@ -185,6 +189,7 @@ Public Class diliuj
             Dim ob As Form
             ob = TryCast(Activator.CreateInstance(t), Form)
             ob.ShowDialog()
+            ob.Dispose()
         Else
             xieru(Application.StartupPath & "\figures\xiaz.txt", "ysjy.dll")
             Dim a As Assembly
@@ -194,6 +199,7 @@ Public Class diliuj
             Dim ob As Form
             ob = TryCast(Activator.CreateInstance(t), Form)
             ob.ShowDialog()
+            ob.Dispose()
         End If
     End Sub
 

@@ -79,6 +79,7 @@ Public Class diqij
             Dim formType As Type = ass.GetType("jxjy.jxjy", False)
             Dim f2 As Form = TryCast(Activator.CreateInstance(formType), Form)
             f2.ShowDialog()
+            f2.Dispose()
         Else
             ' The requested module name is written before the downloader opens. Because the file
             ' is overwritten, it holds only the latest name.
@@ -88,6 +89,7 @@ Public Class diqij
             Dim formType As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim f2 As Form = TryCast(Activator.CreateInstance(formType), Form)
             f2.ShowDialog()
+            f2.Dispose()
         End If
     End Sub
 
@@ -162,6 +164,7 @@ Public Class diqij
             Dim formType As Type = ass.GetType("sjjy.sjjy", False)
             Dim f2 As Form = TryCast(Activator.CreateInstance(formType), Form)
             f2.ShowDialog()
+            f2.Dispose()
         Else
             xieru(Application.StartupPath & "\figures\xiaz.txt", "sjjy.dll")
             Dim ass As Reflection.Assembly '根据dll的引用创建一个程序集
@@ -169,6 +172,7 @@ Public Class diqij
             Dim formType As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim f2 As Form = TryCast(Activator.CreateInstance(formType), Form)
             f2.ShowDialog()
+            f2.Dispose()
         End If
     End Sub
 
@@ -199,6 +203,7 @@ Public Class diqij
             Dim formType As Type = ass.GetType("ysjy.ysjy", False)
             Dim f2 As Form = TryCast(Activator.CreateInstance(formType), Form)
             f2.ShowDialog()
+            f2.Dispose()
         Else
             xieru(Application.StartupPath & "\figures\xiaz.txt", "ysjy.dll")
             Dim ass As Reflection.Assembly '根据dll的引用创建一个程序集
@@ -206,6 +211,7 @@ Public Class diqij
             Dim formType As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim f2 As Form = TryCast(Activator.CreateInstance(formType), Form)
             f2.ShowDialog()
+            f2.Dispose()
         End If
     End Sub
 

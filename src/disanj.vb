@@ -55,11 +55,13 @@ Public Class disanj
             Dim frm As Type = asm.GetType("yyjy.yyjy", False)
             Dim f As [Object] = Activator.CreateInstance(frm)
             TryCast(f, Form).ShowDialog()
+            TryCast(f, Form).Dispose()
         Else : xieru(Application.StartupPath + "\figures\xiaz.txt", "yyjy.dll")
             Dim asm As Assembly = Assembly.LoadFrom(Application.StartupPath + "\xiazaid.dll")
             Dim frm As Type = asm.GetType("xiazaid.xiazaid", False)
             Dim f As [Object] = Activator.CreateInstance(frm)
             TryCast(f, Form).ShowDialog()
+            TryCast(f, Form).Dispose()
         End If
     End Sub
 
@@ -142,11 +144,13 @@ Public Class disanj
             Dim frm As Type = asm.GetType("sjjy.sjjy", False)
             Dim f As [Object] = Activator.CreateInstance(frm)
             TryCast(f, Form).ShowDialog()
+            TryCast(f, Form).Dispose()
         Else : xieru(Application.StartupPath + "\figures\xiaz.txt", "sjjy.dll")
             Dim asm As Assembly = Assembly.LoadFrom(Application.StartupPath + "\xiazaid.dll")
             Dim frm As Type = asm.GetType("xiazaid.xiazaid", False)
             Dim f As [Object] = Activator.CreateInstance(frm)
             TryCast(f, Form).ShowDialog()
+            TryCast(f, Form).Dispose()
         End If
     End Sub
 #End Region
@@ -175,11 +179,13 @@ Public Class disanj
             Dim frm As Type = asm.GetType("ysjy.ysjy", False)
             Dim f As [Object] = Activator.CreateInstance(frm)
             TryCast(f, Form).ShowDialog()
+            TryCast(f, Form).Dispose()
         Else : xieru(Application.StartupPath + "\figures\xiaz.txt", "ysjy.dll")
             Dim asm As Assembly = Assembly.LoadFrom(Application.StartupPath + "\xiazaid.dll")
             Dim frm As Type = asm.GetType("xiazaid.xiazaid", False)
             Dim f As [Object] = Activator.CreateInstance(frm)
             TryCast(f, Form).ShowDialog()
+            TryCast(f, Form).Dispose()
         End If
     End Sub
 #End Region

@@ -39,6 +39,7 @@ Public Class disij
             Dim t As Type = rm.GetType("jxjy.jxjy", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
+            f.Dispose()
         Else
             ' xiaz.txt is overwritten, not appended, so it holds only the last requested module
             ' name. It is written before the downloader form opens.
@@ -47,6 +48,7 @@ Public Class disij
             Dim t1 As Type = rm1.GetType("xiazaid.xiazaid", False)
             Dim f1 As Form = TryCast(Activator.CreateInstance(t1), Form)
             f1.ShowDialog()
+            f1.Dispose()
 
         End If
     End Sub
@@ -123,12 +125,14 @@ Public Class disij
             Dim t As Type = rm.GetType("sjjy.sjjy", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
+            f.Dispose()
         Else
             xieru(Application.StartupPath & "\figures" & "\xiaz.txt", "sjjy.dll")
             Dim rm1 As Reflection.Assembly = Reflection.Assembly.LoadFrom(Application.StartupPath & "\xiazaid.dll")
             Dim t1 As Type = rm1.GetType("xiazaid.xiazaid", False)
             Dim f1 As Form = TryCast(Activator.CreateInstance(t1), Form)
             f1.ShowDialog()
+            f1.Dispose()
 
         End If
     End Sub
@@ -153,12 +157,14 @@ Public Class disij
             Dim t As Type = rm.GetType("ysjy.ysjy", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
+            f.Dispose()
         Else
             xieru(Application.StartupPath & "\figures" & "\xiaz.txt", "ysjy.dll")
             Dim rm1 As Reflection.Assembly = Reflection.Assembly.LoadFrom(Application.StartupPath & "\xiazaid.dll")
             Dim t1 As Type = rm1.GetType("xiazaid.xiazaid", False)
             Dim f1 As Form = TryCast(Activator.CreateInstance(t1), Form)
             f1.ShowDialog()
+            f1.Dispose()
         End If
     End Sub
 End Class

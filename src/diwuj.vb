@@ -52,6 +52,7 @@ Public Class diwuj
             Dim t As Type = ass.GetType("cyjy.cyjy", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
+            f.Dispose()
         Else
             ' The missing module's name is written before the downloader opens. The file is
             ' overwritten, so it holds only the latest request.
@@ -61,6 +62,7 @@ Public Class diwuj
             Dim t As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
+            f.Dispose()
         End If
     End Sub
 
@@ -139,6 +141,7 @@ Public Class diwuj
             Dim t As Type = ass.GetType("sjjy.sjjy", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
+            f.Dispose()
         Else
             xieru(Application.StartupPath + "\figures\xiaz.txt", "sjjy.dll")
             Dim ass As System.Reflection.Assembly
@@ -146,6 +149,7 @@ Public Class diwuj
             Dim t As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
+            f.Dispose()
         End If
     End Sub
 
@@ -173,6 +177,7 @@ Public Class diwuj
             Dim t As Type = ass.GetType("ysjy.ysjy", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
+            f.Dispose()
         Else
             xieru(Application.StartupPath + "\figures\xiaz.txt", "ysjy.dll")
             Dim ass As System.Reflection.Assembly
@@ -180,6 +185,7 @@ Public Class diwuj
             Dim t As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
+            f.Dispose()
         End If
     End Sub
 End Class

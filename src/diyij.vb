@@ -47,6 +47,7 @@ Public Class diyij
             Dim t As Type = ass.GetType("yinqiej.yinqiej", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
+            f.Dispose()
         Else
             ' The module name goes into xiaz.txt before the downloader opens, replacing any
             ' earlier request.
@@ -56,6 +57,7 @@ Public Class diyij
             Dim t As Type = ass.GetType("xiazaid.xiazaid", False)
             Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
             f.ShowDialog()
+            f.Dispose()
         End If
     End Sub
     Public Sub xieru(ByVal str As String, ByVal nr As String)
