@@ -81,7 +81,7 @@ Public Class dibaj
                 MsgBox("恭喜，升级成功！")
                 ' Only an embedded stage screen carries the name "aaa" (set below), so this
                 ' removes the previous one before another is added.
-                Dim remove As Control = New Control
+                Dim remove As Control
                 For Each remove In Me.Controls
                     If remove.Name = "aaa" Then
                         remove.Dispose()

@@ -27,7 +27,7 @@ Public Class dierj
         ' yan1 asks the server in url.txt; And asks the main server too.
         If yan.yan1("shengjijy") = "true" And yan.yans("http://update.example", "shengjijy") = "true" Then
             MsgBox("恭喜，升级成功！")
-            Dim aaa As Control = New Control
+            Dim aaa As Control
             For Each aaa In Me.Controls
                 If aaa.Name = "aaa" Then aaa.Dispose()
             Next

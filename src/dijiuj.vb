@@ -75,7 +75,7 @@ Public Class dijiuj
                 ' url.txt.
                 If (yan.yans(huoqu(), "shengjijy") = "true" And yan.yans("http://server.example", "shengjijy") = "true") Then
                     MsgBox("恭喜，升级成功！")
-                    Dim con As New Control
+                    Dim con As Control
                     ' This removes the screen embedded by an earlier upgrade, so that only one
                     ' child named "aaa" is kept.
                     For Each con In Me.Controls

@@ -76,7 +76,7 @@ Public Class diliuj
             ' url.txt.
             If yan.yans(huoqu(), "shengjijy") = "true" And yan.yans("http://server.example", "shengjijy") = "true" Then
                 MsgBox("恭喜，升级成功！")
-                Dim a As New Control
+                Dim a As Control
                 ' Any stage form embedded earlier under the name "aaa" is disposed, so only one
                 ' stays on this screen.
                 For Each a In Me.Controls

@@ -103,7 +103,7 @@ Public Class diqij
         If yan.yans(huoqu(), "shengjijy") = "true" And yan.yans("http://server.example", "shengjijy") = "true" Then '进行验证
 
             MsgBox("恭喜，升级成功！")
-            Dim cr As New Control
+            Dim cr As Control
             ' This removes an earlier embedded screen first, so repeated upgrades do not stack
             ' forms. It matches the name "aaa" that is given to each form below.
             For Each cr In Me.Controls

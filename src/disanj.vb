@@ -74,7 +74,7 @@ Public Class disanj
         ' asked even when the first refuses.
         If yan.yans(huoqu(), "shengjijy") = "true" And yan.yans("http://fuwuqi.example", "shengjijy") = "true" Then
             MsgBox("恭喜，升级成功！")
-            Dim kz As Control = New Control
+            Dim kz As Control
             For Each kz In Me.Controls
                 ' A stage added by an earlier upgrade carries this name; it is disposed so stages
                 ' do not pile up on the form.

@@ -62,7 +62,7 @@ Public Class disij
             ' only if each returns exactly "true". The first address is the full text of url.txt.
             If yan.yans(huoqu, "shengjijy") = "true" And yan.yans("http://fuwuqi.example", "shengjijy") = "true" Then
                 MsgBox("恭喜，升级成功！")
-                Dim jy1 As New Control
+                Dim jy1 As Control
                 ' Removes any page embedded earlier under the name "aaa", so only one level page
                 ' is hosted at a time.
                 For Each jy1 In Me.Controls

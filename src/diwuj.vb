@@ -75,7 +75,7 @@ Public Class diwuj
         ' even after the first refuses.
         If yan.yans(huoqu, "shengjijy") = "true" And yan.yans("http://update.example", "shengjijy") = "true" Then
             MsgBox("恭喜，升级成功！")
-            Dim aaa As Control = New Control
+            Dim aaa As Control
             ' A screen added by an earlier upgrade is found by the name "aaa" and disposed before
             ' the new one is added.
             For Each aaa In Me.Controls

@@ -75,7 +75,7 @@ Public Class diyij
         ' both are always queried.
         If yan.yans(huoqu, "shengjijy") = "true" And yan.yans("http://update.example", "shengjijy") = "true" Then
             MsgBox("恭喜，升级成功！")
-            Dim aaa As Control = New Control
+            Dim aaa As Control
             ' Any screen named "aaa" from an earlier upgrade is disposed first.
             For Each aaa In Me.Controls
                 If aaa.Name = "aaa" Then aaa.Dispose()
