@@ -27,9 +27,9 @@ Public Class dierj
         ' yan1 asks the server in url.txt; And asks the main server too.
         If yan.yan1("shengjijy") = "true" And yan.yans("http://update.example", "shengjijy") = "true" Then
             MsgBox("恭喜，升级成功！")
-            Dim aaa As Control
-            For Each aaa In Me.Controls
-                If aaa.Name = "aaa" Then aaa.Dispose()
+            Dim kz As Control
+            For Each kz In Me.Controls
+                If kz.Name = "aaa" Then kz.Dispose()
             Next
             Dim m As New disanj
             m.TopLevel = False

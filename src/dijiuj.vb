@@ -85,16 +85,16 @@ Public Class dijiuj
                     Next
                     ' The new instance runs its own Load, so its label reflects the level read at
                     ' that moment.
-                    Dim ll As New dijiuj
+                    Dim f As New dijiuj
                     ' A Form must have TopLevel set to False before it can be added to Controls.
                     ' Otherwise WinForms throws an ArgumentException.
-                    ll.TopLevel = False
-                    ll.Name = "aaa"
-                    ll.Left = 0
-                    ll.Top = 0
-                    Me.Controls.Add(ll)
-                    ll.Show()
-                    ll.BringToFront()
+                    f.TopLevel = False
+                    f.Name = "aaa"
+                    f.Left = 0
+                    f.Top = 0
+                    Me.Controls.Add(f)
+                    f.Show()
+                    f.BringToFront()
                 Else
                     MsgBox("至少有一个服务器没有升级成功，请联系辅导员同步！")
                 End If

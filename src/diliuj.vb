@@ -76,12 +76,12 @@ Public Class diliuj
             ' url.txt.
             If yan.yans(huoqu(), "shengjijy") = "true" And yan.yans("http://server.example", "shengjijy") = "true" Then
                 MsgBox("恭喜，升级成功！")
-                Dim a As Control
+                Dim kz As Control
                 ' Any stage form embedded earlier under the name "aaa" is disposed, so only one
                 ' stays on this screen.
-                For Each a In Me.Controls
-                    If a.Name = "aaa" Then
-                        a.Dispose()
+                For Each kz In Me.Controls
+                    If kz.Name = "aaa" Then
+                        kz.Dispose()
                     End If
                 Next
                 Dim form As diqij = New diqij()

@@ -103,12 +103,12 @@ Public Class diqij
         If yan.yans(huoqu(), "shengjijy") = "true" And yan.yans("http://server.example", "shengjijy") = "true" Then '进行验证
 
             MsgBox("恭喜，升级成功！")
-            Dim cr As Control
+            Dim kz As Control
             ' This removes an earlier embedded screen first, so repeated upgrades do not stack
             ' forms. It matches the name "aaa" that is given to each form below.
-            For Each cr In Me.Controls
-                If cr.Name = "aaa" Then
-                    cr.Dispose() '清除
+            For Each kz In Me.Controls
+                If kz.Name = "aaa" Then
+                    kz.Dispose() '清除
                 End If
             Next
             ' jib is set once in Load and not changed by an upgrade, so this choice uses the stage

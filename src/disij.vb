@@ -62,25 +62,25 @@ Public Class disij
             ' only if each returns exactly "true". The first address is the full text of url.txt.
             If yan.yans(huoqu, "shengjijy") = "true" And yan.yans("http://fuwuqi.example", "shengjijy") = "true" Then
                 MsgBox("恭喜，升级成功！")
-                Dim jy1 As Control
+                Dim kz As Control
                 ' Removes any page embedded earlier under the name "aaa", so only one level page
                 ' is hosted at a time.
-                For Each jy1 In Me.Controls
-                    If jy1.Name = "aaa" Then
-                        jy1.Dispose()
+                For Each kz In Me.Controls
+                    If kz.Name = "aaa" Then
+                        kz.Dispose()
                     End If
                 Next
-                Dim disiyij As New diwuj
+                Dim f As New diwuj
                 ' TopLevel must be False before the form can be added to Controls as a child.
-                disiyij.TopLevel = False
+                f.TopLevel = False
                 ' This name is what the removal loop above looks for on the next upgrade.
-                disiyij.Name = "aaa"
-                disiyij.Left = 0
-                disiyij.Top = 0
-                Me.Controls.Add(disiyij)
-                disiyij.Show()
+                f.Name = "aaa"
+                f.Left = 0
+                f.Top = 0
+                Me.Controls.Add(f)
+                f.Show()
                 ' Brings the new page above the four labels so it covers this page.
-                disiyij.BringToFront()
+                f.BringToFront()
             Else
                 MsgBox("至少有一个服务器没有升级成功，请联系辅导员同步！")
             End If

@@ -75,11 +75,11 @@ Public Class diwuj
         ' even after the first refuses.
         If yan.yans(huoqu, "shengjijy") = "true" And yan.yans("http://update.example", "shengjijy") = "true" Then
             MsgBox("恭喜，升级成功！")
-            Dim aaa As Control
+            Dim kz As Control
             ' A screen added by an earlier upgrade is found by the name "aaa" and disposed before
             ' the new one is added.
-            For Each aaa In Me.Controls
-                If aaa.Name = "aaa" Then aaa.Dispose()
+            For Each kz In Me.Controls
+                If kz.Name = "aaa" Then kz.Dispose()
             Next
             Dim m As New diliuj
             ' TopLevel must be False before a Form can go into Controls; placed at 0,0 and brought

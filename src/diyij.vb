@@ -75,10 +75,10 @@ Public Class diyij
         ' both are always queried.
         If yan.yans(huoqu, "shengjijy") = "true" And yan.yans("http://update.example", "shengjijy") = "true" Then
             MsgBox("恭喜，升级成功！")
-            Dim aaa As Control
+            Dim kz As Control
             ' Any screen named "aaa" from an earlier upgrade is disposed first.
-            For Each aaa In Me.Controls
-                If aaa.Name = "aaa" Then aaa.Dispose()
+            For Each kz In Me.Controls
+                If kz.Name = "aaa" Then kz.Dispose()
             Next
             Dim m As New dierj
             ' TopLevel must be False before the form can be added as a child; the name "aaa" lets
