@@ -116,9 +116,8 @@ Public Class dibaj
     ''' <summary>
     ''' Overwrites the file with nr, encoded as GB2312.
     ''' </summary>
-    Sub xieru(ByVal str As String, ByVal nr As String)
-        Dim filePath As String = str
-        Dim sw As New System.IO.StreamWriter(filePath, False, System.Text.Encoding.GetEncoding("GB2312"))
+    Sub xieru(ByVal path As String, ByVal nr As String)
+        Dim sw As New System.IO.StreamWriter(path, False, System.Text.Encoding.GetEncoding("GB2312"))
         sw.Write(nr)
         sw.Close()
     End Sub

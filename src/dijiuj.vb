@@ -111,16 +111,14 @@ Public Class dijiuj
     Public Function huoqu() As String
         Dim strFilePath As String = Application.StartupPath + "/figures/url.txt"
         Dim objStreamReader As New System.IO.StreamReader(strFilePath, System.Text.Encoding.Default)
-        Dim strLine As String = objStreamReader.ReadToEnd
+        huoqu = objStreamReader.ReadToEnd
         objStreamReader.Close()
-        huoqu = strLine
     End Function
     ''' <summary>
     ''' This overwrites the file rather than appending to it, and writes GB2312 text.
     ''' </summary>
-    Public Sub xieru(ByVal str As String, ByVal nr As String)
-        Dim FILE_NAME As String = str
-        Dim writer As System.IO.StreamWriter = New System.IO.StreamWriter(FILE_NAME, False, System.Text.Encoding.GetEncoding("GB2312"))
+    Public Sub xieru(ByVal path As String, ByVal nr As String)
+        Dim writer As System.IO.StreamWriter = New System.IO.StreamWriter(path, False, System.Text.Encoding.GetEncoding("GB2312"))
         writer.Write(nr)
         writer.Close()
     End Sub

@@ -113,12 +113,10 @@ Public Class diliuj
         sr.Close()
     End Function
 
-    Public Sub xieru(ByVal str As String, ByVal nr As String)
-        Dim s As String
-        s = str
+    Public Sub xieru(ByVal path As String, ByVal nr As String)
         Dim fs As StreamWriter
         ' Append is False, so each call overwrites the file; text is written in GB2312.
-        fs = New StreamWriter(s, False, Encoding.GetEncoding("GB2312"))
+        fs = New StreamWriter(path, False, Encoding.GetEncoding("GB2312"))
         fs.Write(nr)
         fs.Close()
     End Sub

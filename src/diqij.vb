@@ -14,20 +14,16 @@ Public Class diqij
         path = Application.StartupPath & "/figures/url.txt"
         ' The whole file is returned as it is, with no trimming, so a trailing line break becomes
         ' part of the address.
-        Dim sr2 As New System.IO.StreamReader(path, System.Text.Encoding.Default)
-        Dim s2 As String
-        s2 = sr2.ReadToEnd
-        sr2.Close()
-        huoqu = s2
+        Dim sr As New System.IO.StreamReader(path, System.Text.Encoding.Default)
+        huoqu = sr.ReadToEnd
+        sr.Close()
     End Function
 #End Region
 
 #End Region
 
 #Region "一个IO写入函数"
-    Public Sub xieru(ByVal str As String, ByVal nr As String)
-        Dim path As String
-        path = str
+    Public Sub xieru(ByVal path As String, ByVal nr As String)
         ' This overwrites the file rather than appending, and writes it in GB2312.
         Dim s As New System.IO.StreamWriter(path, False, System.Text.Encoding.GetEncoding("GB2312"))
         s.Write(nr)

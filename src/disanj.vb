@@ -112,8 +112,7 @@ Public Class disanj
     ''' <summary>
     ''' Overwrites the file in GB2312 rather than appending.
     ''' </summary>
-    Sub xieru(ByVal str As String, ByVal nr As String)
-        Dim path As String = str
+    Sub xieru(ByVal path As String, ByVal nr As String)
         Dim textStreamWriter As StreamWriter = New StreamWriter(path, False, System.Text.Encoding.GetEncoding("GB2312"))
         textStreamWriter.Write(nr)
         textStreamWriter.Close()

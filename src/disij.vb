@@ -97,11 +97,9 @@ Public Class disij
         huoqu = sr.ReadToEnd()
         sr.Close()
     End Function
-    Sub xieru(ByVal str As String, ByVal nr As String)
-        Dim file As String
-        file = str
+    Sub xieru(ByVal path As String, ByVal nr As String)
         ' False overwrites the file. The text is written in GB2312.
-        Dim sw As New System.IO.StreamWriter(file, False, System.Text.Encoding.GetEncoding("GB2312"))
+        Dim sw As New System.IO.StreamWriter(path, False, System.Text.Encoding.GetEncoding("GB2312"))
         sw.Write(nr)
         sw.Close()
     End Sub

@@ -110,9 +110,8 @@ Public Class diwuj
     ''' <summary>
     ''' Overwrites the file with nr in GB2312.
     ''' </summary>
-    Public Sub xieru(ByVal str As String, ByVal nr As String)
-        Dim saveFileName As String = str
-        Dim sw As New StreamWriter(saveFileName, False, System.Text.Encoding.GetEncoding("GB2312"))
+    Public Sub xieru(ByVal path As String, ByVal nr As String)
+        Dim sw As New StreamWriter(path, False, System.Text.Encoding.GetEncoding("GB2312"))
         sw.Write(nr)
         sw.Close()
     End Sub

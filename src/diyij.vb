@@ -60,9 +60,8 @@ Public Class diyij
             f.Dispose()
         End If
     End Sub
-    Public Sub xieru(ByVal str As String, ByVal nr As String)
-        Dim saveFileName As String = str
-        Dim sw As New StreamWriter(saveFileName, False, System.Text.Encoding.GetEncoding("GB2312"))
+    Public Sub xieru(ByVal path As String, ByVal nr As String)
+        Dim sw As New StreamWriter(path, False, System.Text.Encoding.GetEncoding("GB2312"))
         sw.Write(nr)
         sw.Close()
     End Sub
