@@ -52,16 +52,16 @@ Public Class disanj
             Dim asm As Assembly = Assembly.LoadFrom(Application.StartupPath + "\yyjy.dll")
             ' The type must exist and be a Form with a public parameterless constructor. A missing
             ' type gives Nothing here, and CreateInstance then throws.
-            Dim frm As Type = asm.GetType("yyjy.yyjy", False)
-            Dim f As [Object] = Activator.CreateInstance(frm)
-            TryCast(f, Form).ShowDialog()
-            TryCast(f, Form).Dispose()
+            Dim t As Type = asm.GetType("yyjy.yyjy", False)
+            Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
+            f.ShowDialog()
+            f.Dispose()
         Else : xieru(Application.StartupPath + "\figures\xiaz.txt", "yyjy.dll")
             Dim asm As Assembly = Assembly.LoadFrom(Application.StartupPath + "\xiazaid.dll")
-            Dim frm As Type = asm.GetType("xiazaid.xiazaid", False)
-            Dim f As [Object] = Activator.CreateInstance(frm)
-            TryCast(f, Form).ShowDialog()
-            TryCast(f, Form).Dispose()
+            Dim t As Type = asm.GetType("xiazaid.xiazaid", False)
+            Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
+            f.ShowDialog()
+            f.Dispose()
         End If
     End Sub
 
@@ -140,16 +140,16 @@ Public Class disanj
     Private Sub Label3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label3.Click
         If IO.File.Exists(Application.StartupPath + "\sjjy.dll") Then
             Dim asm As Assembly = Assembly.LoadFrom(Application.StartupPath + "\sjjy.dll")
-            Dim frm As Type = asm.GetType("sjjy.sjjy", False)
-            Dim f As [Object] = Activator.CreateInstance(frm)
-            TryCast(f, Form).ShowDialog()
-            TryCast(f, Form).Dispose()
+            Dim t As Type = asm.GetType("sjjy.sjjy", False)
+            Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
+            f.ShowDialog()
+            f.Dispose()
         Else : xieru(Application.StartupPath + "\figures\xiaz.txt", "sjjy.dll")
             Dim asm As Assembly = Assembly.LoadFrom(Application.StartupPath + "\xiazaid.dll")
-            Dim frm As Type = asm.GetType("xiazaid.xiazaid", False)
-            Dim f As [Object] = Activator.CreateInstance(frm)
-            TryCast(f, Form).ShowDialog()
-            TryCast(f, Form).Dispose()
+            Dim t As Type = asm.GetType("xiazaid.xiazaid", False)
+            Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
+            f.ShowDialog()
+            f.Dispose()
         End If
     End Sub
 #End Region
@@ -175,16 +175,16 @@ Public Class disanj
     Private Sub Label4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label4.Click
         If IO.File.Exists(Application.StartupPath + "\ysjy.dll") Then
             Dim asm As Assembly = Assembly.LoadFrom(Application.StartupPath + "\ysjy.dll")
-            Dim frm As Type = asm.GetType("ysjy.ysjy", False)
-            Dim f As [Object] = Activator.CreateInstance(frm)
-            TryCast(f, Form).ShowDialog()
-            TryCast(f, Form).Dispose()
+            Dim t As Type = asm.GetType("ysjy.ysjy", False)
+            Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
+            f.ShowDialog()
+            f.Dispose()
         Else : xieru(Application.StartupPath + "\figures\xiaz.txt", "ysjy.dll")
             Dim asm As Assembly = Assembly.LoadFrom(Application.StartupPath + "\xiazaid.dll")
-            Dim frm As Type = asm.GetType("xiazaid.xiazaid", False)
-            Dim f As [Object] = Activator.CreateInstance(frm)
-            TryCast(f, Form).ShowDialog()
-            TryCast(f, Form).Dispose()
+            Dim t As Type = asm.GetType("xiazaid.xiazaid", False)
+            Dim f As Form = TryCast(Activator.CreateInstance(t), Form)
+            f.ShowDialog()
+            f.Dispose()
         End If
     End Sub
 #End Region
