@@ -202,35 +202,35 @@ Public Class diliuj
     End Sub
 
     Private Sub diliuj_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim mc As Integer
+        Dim jib As Integer
         ' The stage is the stored value plus one; for example, a stored 8 gives 9 and the label
         ' "第九阶段".
-        mc = Int(yan.yan1("yanzhengxinxjyg")) + 1
+        jib = Int(yan.yan1("yanzhengxinxjyg")) + 1
         ' From stage 24 on, the hidden Label5 image is shown.
-        If mc >= 24 Then
+        If jib >= 24 Then
             Label5.Visible = True
         End If
         ' Only 6, 9, 12, 15, 18, 21 and 24 change the text; any other value keeps the designer
         ' text "第六阶段".
-        If mc = 6 Then
+        If jib = 6 Then
             Ljibie.Text = "第六阶段"
         End If
-        If mc = 9 Then
+        If jib = 9 Then
             Ljibie.Text = "第九阶段"
         End If
-        If mc = 12 Then
+        If jib = 12 Then
             Ljibie.Text = "第十二阶段"
         End If
-        If mc = 15 Then
+        If jib = 15 Then
             Ljibie.Text = "第十五阶段"
         End If
-        If mc = 18 Then
+        If jib = 18 Then
             Ljibie.Text = "第十八阶段"
         End If
-        If mc = 21 Then
+        If jib = 21 Then
             Ljibie.Text = "第二十一阶段"
         End If
-        If mc = 24 Then
+        If jib = 24 Then
             Ljibie.Text = "第二十四阶段"
         End If
     End Sub
