@@ -5,8 +5,6 @@
 Public Class diqij
     Dim yan As New yanzh
     Dim jib As Integer
-#Region "获取公钥"
-
 #Region "获取网址"
     '获取网址，用于进行验证
     Public Function huoqu() As String
@@ -20,8 +18,6 @@ Public Class diqij
     End Function
 #End Region
 
-#End Region
-
 #Region "一个IO写入函数"
     Public Sub xieru(ByVal path As String, ByVal nr As String)
         ' This overwrites the file rather than appending, and writes it in GB2312.
@@ -31,7 +27,7 @@ Public Class diqij
     End Sub
 #End Region
 
-#Region "登过注册我的职业界面"
+#Region "阶段界面"
     Private Sub Label2_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label2.MouseMove
         If Label2.Image Is Nothing Then Label2.Image = System.Drawing.Image.FromFile(Application.StartupPath & "/image/hjo.png")
     End Sub

@@ -154,7 +154,7 @@ Public Class disanj
     End Sub
 #End Region
 
-#Region "普通社会第三修改"
+#Region "普通社会"
     Private Sub Label4_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label4.MouseMove
         If Label4.Image Is Nothing Then Label4.Image = Image.FromFile(Application.StartupPath + "/image/xxs1.png")
     End Sub
